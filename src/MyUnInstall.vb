@@ -13,10 +13,10 @@ Public Class MyUnInstall
             ' Started without waiting for exit, so the tool runs alongside the rest of the
             ' removal.
             Process.Start(Pfad & ("\UninstSKReg.exe"))
-            ' Reached only if both earlier steps succeed; any exception skips it and is discarded.
-            MyBase.Uninstall(savedState)
         Catch excep As Exception
         Finally
+            ' Runs even when an earlier step fails, whose exception is discarded.
+            MyBase.Uninstall(savedState)
         End Try
     End Sub
 
