@@ -12,7 +12,7 @@ Public Class MyUnInstall
             KillSafeKey()
             ' Started without waiting for exit, so the tool runs alongside the rest of the
             ' removal.
-            Process.Start(Pfad & ("\UninstSKReg.exe"))
+            Process.Start(Pfad & "\UninstSKReg.exe")
         Catch excep As Exception
         Finally
             ' Runs even when an earlier step fails, whose exception is discarded.
